@@ -7,6 +7,23 @@ Partial Public Class TabPanel
     Public slang As String
     Private OpenFile As LMWebCreatorKernelRes10.ClassOpenFile
     Private m_blnInitDone As Boolean
+
+    Public Sub New(ByVal objmanage As OBJPanel, ByVal obj As LMHypKernelWrp10.CLMObject)
+        InitializeComponent()
+        m_panel = objmanage
+        Me.m_objwrp = obj
+    End Sub
+
+    ''' <summary>
+    ''' Refills the tab from the panel. The init flag is set last, once the controls hold the
+    ''' panel's values.
+    ''' </summary>
+    Public Sub Init()
+        Me.m_objwrp.GetKernel(m_kernel)
+        FillPanelTab()
+        m_blnInitDone = True
+    End Sub
+
     ''' <summary>
     ''' Rebinds the tab to another panel. The init flag is cleared first so control events raised
     ''' while Init refills the tab do not record undo steps or write values back.
