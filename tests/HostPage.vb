@@ -9,7 +9,9 @@ Public Class HostPage
     Public ReadOnly PanelObject As CLMObjectClass
     Public ReadOnly Panel As New OBJPanel()
 
-    Public Sub New(Optional ByVal mobile As Boolean = False)
+    ''' <summary>With a folder: another page of that project, as when the host opens it again.</summary>
+    Public Sub New(Optional ByVal mobile As Boolean = False, Optional ByVal projectFolder As String = Nothing)
+        If projectFolder IsNot Nothing Then Folder = projectFolder
         Directory.CreateDirectory(Folder)
         Kernel = New CLMKernel(mobile, Folder)
         Page = Kernel.CreateObject("page", "LMPAGE.DLL", Nothing)
@@ -31,4 +33,32 @@ Public Class HostPage
         End Using
         Return filename
     End Function
+End Class
+
+''' <summary>The panel's tab shown in a window, as the host shows it.</summary>
+Public Class ShownTab
+    Implements IDisposable
+    Public ReadOnly Window As New Form()
+    Public ReadOnly Page As New TabPage("Panel")
+    Public ReadOnly Tab As TabPanel
+
+    Public Sub New(ByVal panel As OBJPanel)
+        Dim tabs As New TabControl() With {.Dock = DockStyle.Fill}
+        tabs.TabPages.Add(Page)
+        Window.Controls.Add(tabs)
+        Window.Show()
+        panel.ShowTabElement(Page)
+        Tab = CType(Page.Controls(0), TabPanel)
+    End Sub
+
+    ''' <summary>A control of the tab, by its name.</summary>
+    Public Function Item(Of T As Control)(ByVal name As String) As T
+        Return CType(Tab.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>The tab is kept for the next panel, as the host keeps it; the window goes.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Page.Controls.Clear()
+        Window.Dispose()
+    End Sub
 End Class
