@@ -26,7 +26,7 @@ Module Program
             MsgBox("The page could not be loaded: " & pageFile)
         End If
 
-        Dim form As New Form() With {.Text = "Panel - " & pageFile, .Size = New Size(1000, 720)}
+        Dim form As New Form() With {.Text = "Panel - " & pageFile, .Size = New Size(1100, 720)}
         Dim split As New SplitContainer() With {.Dock = DockStyle.Fill}
         Dim canvas As New Panel() With {.Dock = DockStyle.Fill, .BackColor = Color.White}
         AddHandler canvas.Paint, Sub(sender, e) panel.Draw(e.Graphics, panelObject.x, panelObject.y, panelObject.w, panelObject.h)
@@ -74,7 +74,7 @@ Module Program
         tools.Items.Add("Export", Nothing, Sub(sender, e) form.Text = "Panel - exported " & kernel.ExportPage(exportFolder, panel))
         form.Controls.Add(split)
         form.Controls.Add(tools)
-        split.SplitterDistance = 620
+        split.SplitterDistance = 580
         Application.Run(form)
     End Sub
 

@@ -172,8 +172,8 @@ Namespace LMWebCreatorKernelRes10
             End Set
         End Property
 
-        Private Sub m_combo_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles m_combo.SelectionChangeCommitted
-            Couleur = CStr(m_combo.SelectedItem)
+        Private Sub m_combo_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles m_combo.SelectedIndexChanged
+            If m_combo.SelectedItem IsNot Nothing AndAlso CStr(m_combo.SelectedItem) <> m_couleur Then Couleur = CStr(m_combo.SelectedItem)
         End Sub
 
         Private Sub m_button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles m_button.Click
