@@ -29,7 +29,11 @@ Module Program
         Dim form As New Form() With {.Text = "Panel - " & pageFile, .Size = New Size(1100, 720)}
         Dim split As New SplitContainer() With {.Dock = DockStyle.Fill}
         Dim canvas As New Panel() With {.Dock = DockStyle.Fill, .BackColor = Color.White}
-        AddHandler canvas.Paint, Sub(sender, e) panel.Draw(e.Graphics, panelObject.x, panelObject.y, panelObject.w, panelObject.h)
+        ' Each object draws within its own place on the page, as in the host's editor.
+        AddHandler canvas.Paint, Sub(sender, e)
+                                     e.Graphics.SetClip(New Rectangle(panelObject.x, panelObject.y, panelObject.w + 1, panelObject.h + 1))
+                                     panel.Draw(e.Graphics, panelObject.x, panelObject.y, panelObject.w, panelObject.h)
+                                 End Sub
         ' The page is the canvas: when its size changes, a docked panel is placed again.
         AddHandler canvas.Resize, Sub(sender, e)
                                       page.w = canvas.ClientSize.Width
