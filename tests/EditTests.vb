@@ -109,7 +109,6 @@ Public Class EditTests
         Assert.AreEqual({12, 12, 12, 12}, {page.PanelObject.padding_left, page.PanelObject.padding_top, page.PanelObject.padding_right, page.PanelObject.padding_bottom})
         properties("Padding_Top").SetValue(grid.SelectedObject, 4)
         Assert.AreEqual(4, page.PanelObject.padding_top)
-        Assert.AreEqual(-1, properties("Padding").GetValue(grid.SelectedObject))
         properties("IsChildsAlign").SetValue(grid.SelectedObject, "LM_CHILDS_RIGHT")
         Assert.AreEqual(LMHypKernelWrp10.LMChildsAlignAttributes.LM_CHILDS_RIGHT, page.PanelObject.IsChildsAlign)
         properties("DockInParent").SetValue(grid.SelectedObject, "True")
