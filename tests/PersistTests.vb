@@ -3,10 +3,8 @@ Imports System.IO
 ''' <summary>J2 save and load, J10 copy, J11 property bag.</summary>
 Public Class PersistTests
 
-    <Test>
-    Public Sub SavedDesktopPanelLoadsBack()
-        Dim page As New HostPage()
-        Dim image As String = page.MakeImage("bg.png", 40, 30, Color.Red)
+    ''' <summary>Every setting of the panel away from its default, the image a file of the page's folder.</summary>
+    Private Shared Sub SetEverySetting(ByVal page As HostPage)
         With page.Panel
             .m_BackgroundColor1 = "ARGB:FF112233"
             .m_BackgroundColor2 = "GlobalColor3"
@@ -14,9 +12,15 @@ Public Class PersistTests
             .m_dockingEnabled = True
             .m_dockingPosition = OBJPanel.DockingPosition.POS_TOP_RIGHT
             .m_extensibleChecked = True
-            .m_BodyBGFilename = image
+            .m_BodyBGFilename = page.MakeImage("bg.png", 40, 30, Color.Red)
             .m_BodyBGBitmapKeepRatio = OBJPanel.BgBitmapKeepRatio
         End With
+    End Sub
+
+    <Test>
+    Public Sub SavedDesktopPanelLoadsBack()
+        Dim page As New HostPage()
+        SetEverySetting(page)
         Dim pageFile As String = Path.Combine(page.Folder, "page.lmpage")
         page.Kernel.SavePage(pageFile, page.Panel)
         Dim text As String = File.ReadAllText(pageFile)
@@ -99,20 +103,11 @@ Public Class PersistTests
     <Test>
     Public Sub DuplicateCopiesSettings()
         Dim page As New HostPage()
-        With page.Panel
-            .m_BackgroundColor1 = "ARGB:FF0000FF"
-            .m_BackgroundColor2 = "GlobalColor4"
-            .m_GradientStyle = 2
-            .m_dockingEnabled = True
-            .m_dockingPosition = OBJPanel.DockingPosition.POS_BOTTOM_CENTER
-            .m_extensibleChecked = True
-            .m_BodyBGFilename = page.MakeImage("bg.jpg", 10, 10, Color.Blue)
-            .m_BodyBGBitmapKeepRatio = OBJPanel.BgBitmapKeepRatio
-        End With
+        SetEverySetting(page)
         Dim copy As OBJPanel = CType(page.Kernel.DuplicateObject(page.Panel), OBJPanel)
         Assert.AreNotSame(page.Panel, copy)
-        Assert.AreEqual({"ARGB:FF0000FF", "GlobalColor4", page.Panel.m_BodyBGFilename}, {copy.m_BackgroundColor1, copy.m_BackgroundColor2, copy.m_BodyBGFilename})
-        Assert.AreEqual({2, CInt(OBJPanel.DockingPosition.POS_BOTTOM_CENTER), OBJPanel.BgBitmapKeepRatio}, {copy.m_GradientStyle, copy.m_dockingPosition, copy.m_BodyBGBitmapKeepRatio})
+        Assert.AreEqual({"ARGB:FF112233", "GlobalColor3", page.Panel.m_BodyBGFilename}, {copy.m_BackgroundColor1, copy.m_BackgroundColor2, copy.m_BodyBGFilename})
+        Assert.AreEqual({3, CInt(OBJPanel.DockingPosition.POS_TOP_RIGHT), OBJPanel.BgBitmapKeepRatio}, {copy.m_GradientStyle, copy.m_dockingPosition, copy.m_BodyBGBitmapKeepRatio})
         Assert.IsTrue(copy.m_dockingEnabled And copy.m_extensibleChecked)
         Assert.IsTrue(copy.m_objectwrp.IsFullWidth)
         Assert.IsFalse(page.PanelObject.IsFullWidth)
