@@ -444,7 +444,7 @@ Public Class OBJPanel
         baseImageName = ""
         m_kernel.GetExportName(m_BodyBGFilename, baseImageName)
         imageExt = baseImageName.Substring(baseImageName.LastIndexOf("."), baseImageName.Length - baseImageName.LastIndexOf("."))
-        If imageExt = ".gif" Then
+        If imageExt.ToLower = ".gif" Then
             maxValue = 0
             minValue = 0
             Return (1)
@@ -572,15 +572,17 @@ Public Class OBJPanel
             gr.DrawImage(baseImage, New Rectangle(0, 0, newWidth, newHeight), New Rectangle(0, 0, baseImage.Width, baseImage.Height), GraphicsUnit.Pixel)
             gr.Dispose()
 
-            ' JPEG input stays JPEG and everything else is saved as PNG. imageExt is ByRef, so the
-            ' caller's extension changes to ".png" too.
+            ' JPEG input stays JPEG and everything else is saved as PNG, whatever the extension's
+            ' case. imageExt is ByRef, so the caller's extension changes to ".png" for other kinds.
             imgFormat = System.Drawing.Imaging.ImageFormat.Png
-            Select Case imageExt
+            Select Case imageExt.ToLower
                 Case ".jpg"
                     imgFormat = System.Drawing.Imaging.ImageFormat.Jpeg
                 Case ".jpeg"
                     imgFormat = System.Drawing.Imaging.ImageFormat.Jpeg
                 Case ".gif"
+
+                Case ".png"
 
                 Case Else
                     imageExt = ".png"

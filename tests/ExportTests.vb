@@ -111,6 +111,11 @@ Public Class ExportTests
         page.Panel.m_BodyBGFilename = Path.Combine(page.Folder, "notes.txt")
         File.WriteAllText(page.Panel.m_BodyBGFilename, "text")
         StringAssert.DoesNotContain("url(", Exported(page))
+
+        ' An upper-case extension: the copy is written under the name that the CSS gives.
+        page.Panel.m_BodyBGFilename = page.MakeImage("upper.JPG", 1600, 1200, Color.Green)
+        StringAssert.Contains("url(""images/upper_LMResized_2.JPG"")", Exported(page))
+        Assert.IsTrue(File.Exists(Path.Combine(images, "upper_LMResized_2.JPG")))
     End Sub
 
     <Test>
