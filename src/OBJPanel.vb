@@ -944,6 +944,7 @@ Public Class OBJPanel
                     strCSSObj = strCSSObj.Replace("}", filename & "}")
                     strCSSObj = strCSSObj & frameCSS
                 Else
+                    strCSSObj = strCSSObj & frameCSS
                     mediaQueriesString = GenerateOptionalMediaQueryString(userid, maxValue, minValue, imageResizeRatio, baseImageFileName, filename)
                 End If
                 strCSSObj = strCSSObj & mediaQueriesString

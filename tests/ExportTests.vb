@@ -147,6 +147,12 @@ Public Class ExportTests
         html = Exported(page)
         StringAssert.Contains("width:96%;", html)
         StringAssert.Contains(" width: 94%;", html)
+
+        ' A background image keeps the container rule that holds the float and margins.
+        page.Panel.m_BodyBGFilename = page.MakeImage("photo.jpg", 600, 400, Color.Green)
+        html = Exported(page)
+        StringAssert.Contains("#panel1_container{display: inline-block; float: left;", html)
+        StringAssert.Contains("background-image: url(""images/photo.jpg"")", html)
     End Sub
 
 End Class
