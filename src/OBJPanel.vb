@@ -85,7 +85,7 @@ Public Class OBJPanel
             m_objectwrp.margin_top = 3
             m_objectwrp.margin_bottom = 3
             m_objectwrp.margin_left = 0
-            m_objectwrp.margin_left = 0
+            m_objectwrp.margin_right = 0
             m_objectwrp.IsFullWidth = True
             m_objectwrp.NeedContentAlignmentToolbar = True
             m_objectwrp.NeedPaddingToolbar = True
@@ -266,23 +266,28 @@ Public Class OBJPanel
             Dim pen1 As New Pen(Color.Black, 1)
             pen1.DashStyle = Drawing2D.DashStyle.Dash
             graf.DrawRectangle(pen1, xi, yi, wi - 1, hi - 1)
+            pen1.Dispose()
 
             pen1 = New Pen(Color.Black, 1)
             pen1.DashStyle = Drawing2D.DashStyle.Dash
             graf.DrawRectangle(pen1, xi + 1, yi + 1, wi - 3, hi - 3)
+            pen1.Dispose()
 
             pen1 = New Pen(Color.White, 1)
             pen1.DashStyle = Drawing2D.DashStyle.Dash
             graf.DrawRectangle(pen1, xi + 2, yi + 2, wi - 5, hi - 5)
+            pen1.Dispose()
 
             pen1 = New Pen(Color.White, 1)
             pen1.DashStyle = Drawing2D.DashStyle.Dash
             graf.DrawRectangle(pen1, xi + 3, yi + 3, wi - 7, hi - 7)
+            pen1.Dispose()
         Else
             ' The fill is one pixel larger than wi/hi on each axis. GetBrush gets the same
             ' enlarged size, so the gradient ends at the filled edge.
             Dim Br As Brush = GetBrush(m_GradientStyle, Col1, Col2, xi, yi, wi + 1, hi + 1)
             graf.FillRectangle(Br, xi, yi, wi + 1, hi + 1)
+            Br.Dispose()
         End If
 
         If Not (m_BodyBGFilename = "") Then
@@ -492,6 +497,7 @@ Public Class OBJPanel
             If (m_objectwrp.w + BASESIZE_WIDTH >= baseImageBitmap.Width) Or (m_objectwrp.h + BASESIZE_WIDTH >= baseImageBitmap.Height) Or (basesize > 1680) Then
                 'Objects is bigger or too near the original image size
                 'and browsers only efficientlly support up to 2560 pixel wide image
+                baseImageBitmap.Dispose()
                 Return (ratio)
             End If
 
@@ -534,9 +540,8 @@ Public Class OBJPanel
                     ' the two must keep the same pattern.
                     GenerateImage(ratio, BASESIZE_WIDTH * i, fNameWOE & SIZE_STRING & i, imageExt, baseImageBitmap)
                 Next
-
-                baseImageBitmap.Dispose()
             End If
+            baseImageBitmap.Dispose()
 
         Catch ex As Exception
         End Try

@@ -121,6 +121,7 @@ Partial Public Class TabPanel
         If (m_blnInitDone = False) Then Return
         m_kernel.PushUndoModifyObject(Me.m_objwrp, False)
         m_panel.m_dockingPosition = CType(dockingPosition.Position, LMUtilRes10.LMTextPos.TextPosition)
+        m_kernel.ReflectPropertyChange(Me.m_objwrp.objectname)
     End Sub
 
     Private Sub cbxDocking_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxDocking.CheckedChanged
