@@ -363,33 +363,32 @@ Public Class OBJPanel
     End Sub
 
     Public Function GetBackgroundColor() As String
-        Dim iA, iTR As Integer
+        Dim red1, green1, blue1, index1 As Integer
         Dim c1, c2 As String
         Dim tColor1, tColor2 As Color
         Dim rgbColor1, rgbColor2 As String
-        Dim iR, iG, iB, iTG, tg, [iS] As Integer
-        Dim tr As Double, tg2 As Double
+        Dim red2, green2, blue2, index2 As Integer
+        Dim alpha1 As Double, alpha2 As Double
         Dim gradient As String
-        Dim iGs As Integer
-        Dim tempStr As String
+        Dim gradientType As Integer
+        Dim backgroundColorCSS As String
 
-        ' The outputs are read in the order Draw uses: alpha factor 0 to 1, then the three channel
-        ' values in Color.FromArgb order.
-        m_kernel.FindColorInPalette(Me.m_BackgroundColor1, tr, iTR, iR, iB, iTG, -1)
-        m_kernel.FindColorInPalette(Me.m_BackgroundColor2, tg2, tg, iG, iA, [iS], -1)
+        ' The alpha factor is 0 to 1.
+        m_kernel.FindColorInPalette(Me.m_BackgroundColor1, alpha1, red1, green1, blue1, index1, -1)
+        m_kernel.FindColorInPalette(Me.m_BackgroundColor2, alpha2, red2, green2, blue2, index2, -1)
         ' The alpha factor is formatted with N3 in invariant culture so the CSS always uses "." as
         ' the decimal point. Example: 0.5 gives "0.500".
-        rgbColor1 = "rgba(" & iTR & ", " & iR & ", " & iB & ", " & tr.ToString("N3", System.Globalization.CultureInfo.InvariantCulture) & ")"
-        rgbColor2 = "rgba(" & tg & ", " & iG & ", " & iA & ", " & tg2.ToString("N3", System.Globalization.CultureInfo.InvariantCulture) & ")"
+        rgbColor1 = "rgba(" & red1 & ", " & green1 & ", " & blue1 & ", " & alpha1.ToString("N3", System.Globalization.CultureInfo.InvariantCulture) & ")"
+        rgbColor2 = "rgba(" & red2 & ", " & green2 & ", " & blue2 & ", " & alpha2.ToString("N3", System.Globalization.CultureInfo.InvariantCulture) & ")"
         ' Convert.ToInt32 rounds half to even. Example: 0.5 * 255 = 127.5 becomes 128, so the
         ' filter colour starts "#80".
-        tColor1 = Color.FromArgb(Convert.ToInt32(tr * 255), iTR, iR, iB)
-        tColor2 = Color.FromArgb(Convert.ToInt32(tg2 * 255), tg, iG, iA)
+        tColor1 = Color.FromArgb(Convert.ToInt32(alpha1 * 255), red1, green1, blue1)
+        tColor2 = Color.FromArgb(Convert.ToInt32(alpha2 * 255), red2, green2, blue2)
 
         c1 = String.Format("#{0:X2}{1:X2}{2:X2}{3:X2}", tColor1.A, tColor1.R, tColor1.G, tColor1.B)
         c2 = String.Format("#{0:X2}{1:X2}{2:X2}{3:X2}", tColor2.A, tColor2.R, tColor2.G, tColor2.B)
 
-        iGs = 1
+        gradientType = 1
         gradient = ""
         Select Case m_GradientStyle
             Case 0 'No gradient
@@ -406,7 +405,7 @@ Public Class OBJPanel
                            "background-image: -webkit-linear-gradient(left, " & rgbColor1 & " 0%, " & rgbColor2 & " 100%);" &
                            "background-image: linear-gradient(to right, " & rgbColor1 & " 0%, " & rgbColor2 & " 100%);"
             Case 2
-                iGs = 0
+                gradientType = 0
                 gradient = "background-image: -ms-linear-gradient(top, " & rgbColor1 & " 0%, " & rgbColor2 & " 100%);" &
                            "background-image: -moz-linear-gradient(top, " & rgbColor1 & " 0%, " & rgbColor2 & " 100%);" &
                            "background-image: -o-linear-gradient(top, " & rgbColor1 & " 0%, " & rgbColor2 & " 100%);" &
@@ -430,12 +429,11 @@ Public Class OBJPanel
         End Select
         ' The filter takes #AARRGGBB colours. gradientType is 0 only for style 2 (top to bottom)
         ' and 1 for every other style.
-        gradient = gradient & "filter:progid:DXImageTransform.Microsoft.gradient(startColorstr=" & c1 & ",endColorstr=" & c2 & ", gradientType=" & iGs & ");"
-        tempStr = ""
-        If m_GradientStyle = 0 Then tempStr = "background-color: " & rgbColor1 & "; "
-        ' The result is CSS declarations, not a file name. Callers splice it into a rule before
-        ' its closing brace.
-        Return tempStr & " " & gradient
+        gradient = gradient & "filter:progid:DXImageTransform.Microsoft.gradient(startColorstr=" & c1 & ",endColorstr=" & c2 & ", gradientType=" & gradientType & ");"
+        backgroundColorCSS = ""
+        If m_GradientStyle = 0 Then backgroundColorCSS = "background-color: " & rgbColor1 & "; "
+        ' The result is CSS declarations. Callers splice it into a rule before its closing brace.
+        Return backgroundColorCSS & " " & gradient
     End Function
 
     'Return the ratio between height and width of original image
@@ -603,7 +601,7 @@ Public Class OBJPanel
 
     Public Overrides Function ExportCSSObject(fio As KernFileIO.KernFileIO, strCSSObj As String, strCSSFrame As String, userid As String, zindex As Integer, visible As Boolean, _
             x As Integer, y As Integer, w As Integer, h As Integer) As Boolean
-        Dim filename As String
+        Dim backgroundCSS As String
         Dim lw, lh As Integer
         Dim imageResizeRatio As Double
         Dim pLeft, pRight, pTop, pBottom As Integer
@@ -628,7 +626,7 @@ Public Class OBJPanel
         If pheight > 0 And m_objectwrp.autoheight = False Then
             strCSSObj = strCSSObj.Replace("height:" & lh, "height:" & (lh - pheight))
         End If
-        filename = GetBackgroundColor()
+        backgroundCSS = GetBackgroundColor()
         If m_kernel.isjQueryMobileVersion() And m_objectwrp.IsChildsAlign = LMChildsAlignAttributes.LM_CHILDS_CENTER Then
             strCSSObj = strCSSObj.Replace("}", "text-align: center;}")
         End If
@@ -946,11 +944,11 @@ Public Class OBJPanel
                 Dim mediaQueriesString As String = ""
                 If m_BodyBGFilename = "" Then
                     mediaQueriesString = ""
-                    strCSSObj = strCSSObj.Replace("}", filename & "}")
+                    strCSSObj = strCSSObj.Replace("}", backgroundCSS & "}")
                     strCSSObj = strCSSObj & frameCSS
                 Else
                     strCSSObj = strCSSObj & frameCSS
-                    mediaQueriesString = GenerateOptionalMediaQueryString(userid, maxValue, minValue, imageResizeRatio, baseImageFileName, filename)
+                    mediaQueriesString = GenerateOptionalMediaQueryString(userid, maxValue, minValue, imageResizeRatio, baseImageFileName, backgroundCSS)
                 End If
                 strCSSObj = strCSSObj & mediaQueriesString
                 MyBase.ExportCSSObject(fio, strCSSObj, strCSSFrame, userid, zindex, visible, x, y, w, h)
@@ -959,10 +957,10 @@ Public Class OBJPanel
                 strCSSObj = strCSSObj & frameCSS
                 MyBase.ExportCSSObject(fio, strCSSObj, strCSSFrame, userid, zindex, visible, x, y, w, h)
                 If m_BodyBGFilename = "" Or baseImageFileName Is Nothing Then
-                    fio.WriteString("#" & userid & "Alpha {position:absolute;left:0px;top:0px;width:100%;height:100%;" & filename & "}")
+                    fio.WriteString("#" & userid & "Alpha {position:absolute;left:0px;top:0px;width:100%;height:100%;" & backgroundCSS & "}")
                 Else
                     fio.WriteString("#" & userid & "Alpha" & "{position:absolute;left:0px;top:0px;width:100%;height:100%;}")
-                    Dim mediaQueriesString As String = GenerateOptionalMediaQueryString(userid & "Alpha", maxValue, minValue, imageResizeRatio, baseImageFileName, filename)
+                    Dim mediaQueriesString As String = GenerateOptionalMediaQueryString(userid & "Alpha", maxValue, minValue, imageResizeRatio, baseImageFileName, backgroundCSS)
                     fio.WriteString(mediaQueriesString)
                 End If
                 fio.WriteString("#" & userid & "NoAlpha {position:relative;}")
