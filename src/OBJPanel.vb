@@ -113,7 +113,7 @@ Public Class OBJPanel
 
             If m_kernel.GetCurPageVersion() >= m_kernel.VersionStringToDouble("10.0.0.0") Then
                 Dim str As String
-                Dim jsonDataContent As New LitJson.JsonData()
+                Dim jsonDataContent As LitJson.JsonData
                 fio.LoadStringW(str)
                 jsonDataContent = LitJson.JsonMapper.ToObject(str)
                 m_BackgroundColor1 = jsonDataContent("m_BackgroundColor1")
@@ -184,8 +184,7 @@ Public Class OBJPanel
     End Function
 
     Public Overrides Function SetPageMarkerTag() As String
-        Dim PanelTag As String = "Panel {"
-        Return (PanelTag)
+        Return ("Panel {")
     End Function
 
     Public Overrides Function Save(fio As KernFileIO.KernFileIO) As Boolean
@@ -196,9 +195,8 @@ Public Class OBJPanel
         jsonContent("m_GradientStyle") = CStr(m_GradientStyle)
         If Not m_kernel.isjQueryMobileVersion() Then
             jsonContent("m_dockingEnabled") = m_dockingEnabled
-            ' Converting the integer through Enum.Parse and ToString writes the member name, which
-            ' Load parses back.
-            jsonContent("m_dockingPosition") = [Enum].Parse(GetType(DockingPosition), CStr(m_dockingPosition)).ToString()
+            ' The member name is written, which Load parses back.
+            jsonContent("m_dockingPosition") = CType(m_dockingPosition, DockingPosition).ToString()
             jsonContent("m_extensibleChecked") = m_extensibleChecked
             If m_BodyBGFilename <> "" Then
                 jsonContent("m_BodyBGFilename") = m_kernel.FileToRelatifPath(m_BodyBGFilename)
@@ -555,9 +553,6 @@ Public Class OBJPanel
         Dim imgFormat As System.Drawing.Imaging.ImageFormat
 
         Try
-
-            newWidth = 0
-            newHeight = 0
 
             ' The short side becomes newSmallestSize and the long side follows the ratio. Example:
             ' ratio 1.333 with 480 gives 640x480. Ratio 0.75 with 480 gives 480x640.
@@ -1060,7 +1055,6 @@ Public Class OBJPanel
             wrapString = wrapString & "></a>"
         End If
 
-        strTempl = ""
         strTempl = "$(""#" & userid & """).wrap($('" & wrapString & "'));"
         ' A panel docked in its parent with auto height copies its rendered height to the wrapper.
         If m_objectwrp.DockInParent AndAlso m_objectwrp.autoheight Then
@@ -1219,7 +1213,6 @@ Public Class OBJPanel
     End Function
 
     Overrides Sub GetAnchorFlags(ByRef bMove As Boolean, ByRef bForceProportional As Boolean, ByRef bLeft As Boolean, ByRef bTop As Boolean, ByRef bRight As Boolean, ByRef bBottom As Boolean)
-        Dim objparent As CLMObject = CType(m_objectwrp.GetParentObject(), LMHypKernelWrp10.CLMObject)
         MyBase.GetAnchorFlags(bMove, bForceProportional, bLeft, bTop, bRight, bBottom)
     End Sub
 

@@ -120,7 +120,7 @@ Partial Public Class TabPanel
     Private Sub dockingPosition_PositionChanged() Handles dockingPosition.PositionChanged
         If (m_blnInitDone = False) Then Return
         m_kernel.PushUndoModifyObject(Me.m_objwrp, False)
-        m_panel.m_dockingPosition = CType(dockingPosition.Position, LMUtilRes10.LMTextPos.TextPosition)
+        m_panel.m_dockingPosition = dockingPosition.Position
         m_kernel.ReflectPropertyChange(Me.m_objwrp.objectname)
     End Sub
 
@@ -136,7 +136,7 @@ Partial Public Class TabPanel
         If (m_blnInitDone = False) Then Return
         m_kernel.PushUndoModifyObject(Me.m_objwrp, False)
         m_panel.m_extensibleChecked = (cbxExtensible.Checked = True)
-        m_panel.SetIsFullWidth(m_kernel, CType(cbxExtensible.Checked, Boolean))
+        m_panel.SetIsFullWidth(m_kernel, cbxExtensible.Checked)
         m_kernel.ReflectPropertyChange(Me.m_objwrp.objectname)
     End Sub
 
@@ -171,13 +171,6 @@ Partial Public Class TabPanel
     Private Sub butFNSelUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butFNSelUp.Click
         Dim sj As String
         Dim imagefile As String = ""
-
-
-        Dim bFirstTime As Boolean
-
-        If (m_panel.m_BodyBGFilename = "") Then
-            bFirstTime = True
-        End If
 
         ' An empty result means the dialog was cancelled. An unchanged name returns before any
         ' undo step is recorded.
