@@ -56,7 +56,7 @@ Public Class OBJPanel
     Public m_extensibleEnabled As Boolean = True
 
     Public m_BodyBGFilename As String = ""
-    Public m_BodyBGBitmapKeepRatio As Integer = 0
+    Public m_BodyBGBitmapKeepRatio As Integer = BgBitmapStretch
 
     Private m_ResMan As New Resources.ResourceManager("LMPanel.strings", Me.GetType().Assembly)
 
@@ -490,7 +490,7 @@ Public Class OBJPanel
             ' Below this point the object is at least BASESIZE_WIDTH smaller than the image on
             ' both axes, and its base side is at most 1680 (BASESIZE_WIDTH * NumberOfResize).
             ' Otherwise the original file is used as is.
-            If (m_objectwrp.w + BASESIZE_WIDTH >= baseImageBitmap.Width) Or (m_objectwrp.h + BASESIZE_WIDTH >= baseImageBitmap.Height) Or (basesize > 1680) Then
+            If (m_objectwrp.w + BASESIZE_WIDTH >= baseImageBitmap.Width) Or (m_objectwrp.h + BASESIZE_WIDTH >= baseImageBitmap.Height) Or (basesize > BASESIZE_WIDTH * NumberOfResize) Then
                 'Objects is bigger or too near the original image size
                 'and browsers only efficientlly support up to 2560 pixel wide image
                 baseImageBitmap.Dispose()
