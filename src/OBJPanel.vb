@@ -297,20 +297,20 @@ Public Class OBJPanel
                 ' therefore crops as the full-size panel would.
                 Dim divWidth As Double = m_objectwrp.w
                 Dim divHeight As Double = m_objectwrp.h
-                Dim b_ratio As Double = imgHeight / imgWidth
-                Dim c_ratio As Double = divHeight / divWidth
+                Dim imageRatio As Double = imgHeight / imgWidth
+                Dim panelRatio As Double = divHeight / divWidth
                 Dim tempNewHeight As Double
                 Dim tempNewWidth As Double
 
                 ' Cover scaling: when the panel is relatively taller than the image, height is
                 ' matched and the width overflows. Otherwise width is matched and the height
                 ' overflows. The overflow is then cropped from a centred offset.
-                If (c_ratio > b_ratio) Then
+                If (panelRatio > imageRatio) Then
                     tempNewHeight = divHeight
-                    tempNewWidth = divHeight / b_ratio
+                    tempNewWidth = divHeight / imageRatio
                 Else
                     tempNewWidth = divWidth
-                    tempNewHeight = divWidth * b_ratio
+                    tempNewHeight = divWidth * imageRatio
                 End If
 
                 Dim tempBmp As Bitmap = New Bitmap(img, CInt(tempNewWidth), CInt(tempNewHeight))
@@ -628,7 +628,7 @@ Public Class OBJPanel
         ' All panel CSS below is written only when no frame CSS was passed in.
         If (strCSSFrame.Count <= 0) Then
             strCSSObj = strCSSObj.Replace("}", GetPaddingCSSString() & "}")
-            Dim paddingTopBottom As Double
+            Dim heightLessPadding As Double
             Dim minHeight As Double
             Dim frameCSS As String = ""
             Dim newHeight As String = ""
@@ -692,10 +692,10 @@ Public Class OBJPanel
                     ' Both padding-top and padding-bottom must be present in the rule here.
                     ' Example: height 200 with 10 + 10 padding gives a container height of 180px,
                     ' and a negative result is clamped to 0.
-                    paddingTopBottom = Double.Parse(newHeight.Replace("px", "")) - Double.Parse(paddingTopCSSVal.Replace("px", "")) - Double.Parse(paddingBottomCSSVal.Replace("px", ""))
-                    If paddingTopBottom < 0 Then paddingTopBottom = 0
+                    heightLessPadding = Double.Parse(newHeight.Replace("px", "")) - Double.Parse(paddingTopCSSVal.Replace("px", "")) - Double.Parse(paddingBottomCSSVal.Replace("px", ""))
+                    If heightLessPadding < 0 Then heightLessPadding = 0
                     If Not (newHeight = Nothing) Then
-                        frameCSS = frameCSS & " height: " & paddingTopBottom.ToString & "px;"
+                        frameCSS = frameCSS & " height: " & heightLessPadding.ToString & "px;"
                     End If
                 End If
                 If Not (newWidth = Nothing) Then
@@ -1277,13 +1277,13 @@ Public Class OBJPanel
     End Sub
 
     Function IsParentThePage() As Boolean
-        Dim PageNewParentObject As CLMObject = CType(m_objectwrp.GetParentObject(), LMHypKernelWrp10.CLMObject)
-        If (PageNewParentObject Is Nothing) Then
+        Dim parentObject As CLMObject = CType(m_objectwrp.GetParentObject(), LMHypKernelWrp10.CLMObject)
+        If (parentObject Is Nothing) Then
             Return False
         End If
         ' The parent counts as the page only when its dllname is LMPAGE.DLL, compared
         ' case-insensitively.
-        If (PageNewParentObject.dllname.ToUpper() = "LMPAGE.DLL") Then
+        If (parentObject.dllname.ToUpper() = "LMPAGE.DLL") Then
             Return True
         End If
         Return False

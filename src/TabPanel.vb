@@ -94,7 +94,7 @@ Partial Public Class TabPanel
 
     End Sub
 
-    Private Sub UcLibBodyGradientColor1_SettingChanged() Handles UcLibBackgroundColor1.SettingChanged
+    Private Sub UcLibBackgroundColor1_SettingChanged() Handles UcLibBackgroundColor1.SettingChanged
         If (m_blnInitDone = False) Then Return
         ' Undo is pushed before the property changes, so the saved state holds the previous value.
         m_kernel.PushUndoModifyObject(Me.m_objwrp, False)
@@ -102,7 +102,7 @@ Partial Public Class TabPanel
         m_kernel.ReflectPropertyChange(Me.m_objwrp.objectname)
     End Sub
 
-    Private Sub UcLibBodyGradientColor2_SettingChanged() Handles UcLibBackgroundColor2.SettingChanged
+    Private Sub UcLibBackgroundColor2_SettingChanged() Handles UcLibBackgroundColor2.SettingChanged
         If (m_blnInitDone = False) Then Return
         m_kernel.PushUndoModifyObject(Me.m_objwrp, False)
         m_panel.m_BackgroundColor2 = (UcLibBackgroundColor2.Couleur)
@@ -144,53 +144,53 @@ Partial Public Class TabPanel
     ''' Runs when the panel's parent changes and recomputes whether full width is allowed. When
     ''' m_objwrp is not an OBJPanel, m_panel is used and the checkbox is cleared.
     ''' </summary>
-    Private Sub cbxExtensible_EnabledChanged() Handles m_panel.OnParentChange
+    Private Sub m_panel_OnParentChange() Handles m_panel.OnParentChange
         If (m_blnInitDone = False) Then Return
         m_kernel.PushUndoModifyObject(Me.m_objwrp, False)
 
-        Dim objzone As OBJPanel = TryCast(Me.m_objwrp, OBJPanel)
+        Dim panelObject As OBJPanel = TryCast(Me.m_objwrp, OBJPanel)
 
         If (m_kernel.isjQueryMobileVersion()) Then
             extensibleNoticeLabel.Visible = False
             cbxExtensible.Enabled = False
             cbxExtensible.Visible = False
             cbxExtensible.Checked = False
-        ElseIf (objzone Is Nothing) Then
+        ElseIf (panelObject Is Nothing) Then
             extensibleNoticeLabel.Visible = (Me.m_panel.m_extensibleEnabled = False)
             cbxExtensible.Enabled = Me.m_panel.m_extensibleEnabled
             cbxExtensible.Checked = False
         Else
-            extensibleNoticeLabel.Visible = (objzone.m_extensibleEnabled = False)
-            cbxExtensible.Enabled = objzone.m_extensibleEnabled
-            cbxExtensible.Checked = objzone.m_extensibleChecked
+            extensibleNoticeLabel.Visible = (panelObject.m_extensibleEnabled = False)
+            cbxExtensible.Enabled = panelObject.m_extensibleEnabled
+            cbxExtensible.Checked = panelObject.m_extensibleChecked
         End If
         m_kernel.ReflectPropertyChange(Me.m_objwrp.objectname)
     End Sub
 
 
     Private Sub butFNSelUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butFNSelUp.Click
-        Dim sj As String
-        Dim imagefile As String = ""
+        Dim selectedFile As String
+        Dim previousFilename As String = ""
 
         ' An empty result means the dialog was cancelled. An unchanged name returns before any
         ' undo step is recorded.
-        sj = OpenFile.GetImageFile(Me, Me.txtFilename.Text, True)
-        If (sj = "") Then Return
-        If (sj = Me.txtFilename.Text) Then Return
+        selectedFile = OpenFile.GetImageFile(Me, Me.txtFilename.Text, True)
+        If (selectedFile = "") Then Return
+        If (selectedFile = Me.txtFilename.Text) Then Return
 
         m_kernel.PushUndoModifyObject(Me.m_objwrp, False)
 
 
-        Me.txtFilename.Text = sj
+        Me.txtFilename.Text = selectedFile
 
-        imagefile = m_panel.m_BodyBGFilename
+        previousFilename = m_panel.m_BodyBGFilename
 
         m_panel.m_BodyBGFilename = txtFilename.Text
         ' A Nothing result means the extension is not accepted. The previous file name is restored
         ' and the allowed extensions are listed.
         If (m_panel.GetImageFilenameForHTML() Is Nothing) Then
-            m_panel.m_BodyBGFilename = imagefile
-            txtFilename.Text = imagefile
+            m_panel.m_BodyBGFilename = previousFilename
+            txtFilename.Text = previousFilename
             Dim extensions As String = labelExtensionWarning.Text & " " & String.Join(", ", m_panel.validExtensions) & ". " & labelExtensionWarning2.Text
             MsgBox(extensions)
         End If
